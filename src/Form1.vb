@@ -303,7 +303,7 @@ Partial Public Class Form1
 
 
 
-        Me.ImeModeBase = Windows.Forms.ImeMode.Hiragana
+        Me.ImeMode = Windows.Forms.ImeMode.Hiragana
 
     End Sub
 
@@ -314,6 +314,13 @@ Partial Public Class Form1
             WebBrowser1.ScrollBarsEnabled = False
         End If
 
+    End Sub
+
+    Private Sub Form1_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' マウスの左ボタンが押された位置（フォーム内での位置）を記憶する
+        If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
+            mousePoint = New Point(e.X, e.Y)
+        End If
     End Sub
 
     Private Sub Form1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
