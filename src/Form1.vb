@@ -476,7 +476,7 @@ Partial Public Class Form1
             heBody.InnerText = txtNewBody.Text
         End If
 
-        doc.DomDocument.Forms(0).Submit()
+        doc.Forms(0).InvokeMember("submit")
         myWebBrowser2Flag = 0
 
         ''''前処理　写真アップロード
@@ -839,7 +839,7 @@ Partial Public Class Form1
             If ListBox1.SelectedItem = Nothing Then Exit Sub
 
             doc = WebBrowser2.Document
-            doc.DomDocument.Forms(0).Submit()
+            doc.Forms(0).InvokeMember("submit")
             myWebBrowser2Flag = 0
 
             myPhotoName = ""
@@ -986,7 +986,7 @@ Partial Public Class Form1
         If myWebBrowser2Flag <> 1 Then Exit Sub
         Dim doc As HtmlDocument
         doc = WebBrowser2.Document
-        doc.DomDocument.Forms(0).Submit()
+        doc.Forms(0).InvokeMember("submit")
         myWebBrowser2Flag = 0
 
     End Sub

@@ -32,6 +32,39 @@ Public Class FormTests
         Return browser.Url.AbsolutePath
     End Function
 
+    '別の利用者として webmail に直接送る
+    Private Function Post(ByVal mailFrom As String, ByVal mailTo As String, ByVal subject As String, ByVal body As String) As String
+        Dim fields As New Specialized.NameValueCollection
+        fields.Add("MailFrom", mailFrom)
+        fields.Add("MailTo", mailTo)
+        fields.Add("MailSubject", subject)
+        fields.Add("MailBody", body)
+        Using wc As New Net.WebClient
+            Return Text.Encoding.UTF8.GetString(wc.UploadValues(IO.File.ReadAllLines(appPath & "/url.txt")(0).Replace("index.php", "webmail/webmail.php"), fields))
+        End Using
+    End Function
+
+    Private Function ReceiveList() As String
+        Return IO.File.ReadAllText(appPath & "/MailReceiveList.txt", Text.Encoding.Default)
+    End Function
+
+    'メールメニューから n 番目（0 受信Box, 1 送信Box, 2 新規メール作成）を選ぶ
+    Private Sub Choose(ByVal form As keitai.Form1, ByVal n As Integer)
+        Assert.True(WaitFor(Function() form.WebBrowser2.Document IsNot Nothing))
+        form.btnMail.PerformClick()
+        form.ListBox1.SelectedIndex = n
+    End Sub
+
+    '受信Box に、A からの 2 通（新しい方に URL）を受け取って表示する
+    Private Function PhoneWithInbox() As keitai.Form1
+        Dim form As keitai.Form1 = StartPhone()
+        Post("A", My.Computer.Name, "古い題名", "古い本文")
+        Post("A", My.Computer.Name, "新しい題名", "見てください http://127.0.0.1:8716/wwwdoc/page3.php")
+        Choose(form, 0)
+        Assert.True(WaitFor(Function() form.ListBox1.Items.Count = 2))
+        Return form
+    End Function
+
     '表示してスタートページと webmail ページの読み込みを待つ
     Private Function StartPhone() As keitai.Form1
         Dim form As New keitai.Form1
@@ -104,6 +137,136 @@ Public Class FormTests
             Assert.True(form.WebBrowser1.ScrollBarsEnabled)
             form.btnPower.PerformClick()
             Assert.True(form.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MailButtonShowsTheMenuAndInetReturnsToTheBrowser()
+        Using form As keitai.Form1 = StartPhone()
+            form.btnMail.PerformClick()
+            Assert.True(form.Panel1.Visible)
+            Assert.Equal(New Object() {"メール受信Box", "メール送信Box", "新規メール作成"}, form.ListBox1.Items.Cast(Of Object).ToArray())
+            form.btnNet.PerformClick()
+            Assert.True(form.WebBrowser1.Visible And Not form.Panel1.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TimerSubmitReceivesNewMailsFillsTheAddressBookAndShakes()
+        Using form As keitai.Form1 = StartPhone()
+            Post("A", My.Computer.Name, "題名", "本文")
+            Fire(form.Timer2, "Tick", EventArgs.Empty)
+            Assert.True(WaitFor(Function() ReceiveList() <> ""))
+            Assert.Matches("^A#c#.+#c#題名#c#本文\{CrLf\}$", ReceiveList())
+            Assert.True(WaitFor(Function() form.lblMailSend.Visible And form.lblMailSend.Text = "メールを受信しました"))
+            Assert.True(form.Timer3.Enabled)
+            Choose(form, 2)
+            Assert.Contains("A", form.ComboBoxMail.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InboxShowsTheNewestFirstAndOpensTheAddressInAMail()
+        Using form As keitai.Form1 = PhoneWithInbox()
+            Assert.Equal(New Object() {"1: 新しい題名", "2: 古い題名"}, form.ListBox1.Items.Cast(Of Object).ToArray())
+            form.ListBox1.SelectedIndex = 1
+            Assert.Equal("差出人:A", form.lblMailAddress.Text)
+            Assert.Matches("^日時:\d{4}/\d\d/\d\d \d\d:\d\d:\d\d$", form.lblMailDate.Text)
+            Assert.Equal("古い本文", form.lblMailBody.Text)
+            Assert.False(form.lblButtonCenter.Visible)
+            form.ListBox1.SelectedIndex = 0
+            Assert.True(form.lblButtonCenter.Visible)
+            Fire(form.lblButtonCenter, "Click", EventArgs.Empty)
+            Assert.True(WaitFor(Function() PageOf(form.WebBrowser1) = "/wwwdoc/page3.php"))
+            Assert.True(form.WebBrowser1.Visible And Not form.Panel1.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAndUpRemoveTheChosenMailAndRewriteTheList()
+        Using form As keitai.Form1 = PhoneWithInbox()
+            form.ListBox1.SelectedIndex = 0
+            Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+            Assert.Equal(New Object() {"1: 古い題名"}, form.ListBox1.Items.Cast(Of Object).ToArray())
+            Assert.Matches("^A#c#.+#c#古い題名#c#古い本文\{CrLf\}$", ReceiveList())
+            form.btnUp.PerformClick()
+            Assert.Empty(form.ListBox1.Items)
+            Assert.Equal("", ReceiveList())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReplyComposesToTheSenderWithReAndTheBody()
+        Using form As keitai.Form1 = PhoneWithInbox()
+            form.ListBox1.SelectedIndex = 1
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.True(form.txtNewBody.Visible)
+            Assert.Equal("A", form.ComboBoxMail.Text)
+            Assert.Equal("Re: 古い題名", form.txtNewSubject.Text)
+            Assert.Equal("古い本文", form.txtNewBody.Text)
+        End Using
+    End Sub
+
+    '新規メール作成で宛先・題名・本文を入れて送信する
+    Private Sub Send(ByVal form As keitai.Form1, ByVal mailTo As String, ByVal subject As String, ByVal body As String)
+        Choose(form, 2)
+        form.ComboBoxMail.Text = mailTo
+        form.txtNewSubject.Text = subject
+        form.txtNewBody.Text = body
+        Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub SendSubmitsTheWebmailFormRecordsTheMailAndTheReceiverGetsIt()
+        Using form As keitai.Form1 = StartPhone()
+            Send(form, My.Computer.Name, "題名", "本文")
+            Assert.True(form.lblMailSend.Visible And form.lblMailSend.Text = "メール送信中")
+            Assert.Matches("^" & My.Computer.Name & "#c#.+#c#題名#c#本文\{CrLf\}$", IO.File.ReadAllText(appPath & "/MailSendList.txt", Text.Encoding.Default))
+            Assert.True(WaitFor(Function() ReceiveList() <> ""))
+            Assert.Matches("^" & My.Computer.Name & "#c#.+#c#題名#c#本文\{CrLf\}$", ReceiveList())
+            Assert.True(WaitFor(Function() Not form.lblMailSend.Visible))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendWithoutAnAddressSendsNothing()
+        Using form As keitai.Form1 = StartPhone()
+            Send(form, "", "題名", "本文")
+            Assert.False(form.lblMailSend.Visible)
+            Assert.Equal("", IO.File.ReadAllText(appPath & "/MailSendList.txt"))
+            Assert.DoesNotContain("#c#題名#c#", Post("B", "", "", ""))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OutboxShowsSentMailsNewestFirstAndComposesAgain()
+        Using form As keitai.Form1 = StartPhone()
+            Send(form, "B", "一通目", "本文1")
+            Send(form, "C", "二通目", "本文2")
+            Choose(form, 1)
+            Assert.Equal(New Object() {"1: 二通目", "2: 一通目"}, form.ListBox1.Items.Cast(Of Object).ToArray())
+            form.ListBox1.SelectedIndex = 1
+            Assert.Equal("宛先:B", form.lblMailAddress.Text)
+            Assert.Equal("本文1", form.lblMailBody.Text)
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.True(form.txtNewBody.Visible)
+            Assert.Equal("B", form.ComboBoxMail.Text)
+            Assert.Equal("一通目", form.txtNewSubject.Text.Trim())
+            Assert.Equal("本文1", form.txtNewBody.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpamPageOpensAPrefilledMailToSpamMailThatSends()
+        Using form As keitai.Form1 = StartPhone()
+            form.btnUp.PerformClick()
+            form.btnEnter.PerformClick()
+            Assert.True(WaitFor(Function() form.txtNewBody.Visible))
+            Assert.Equal("spam_Mail", form.ComboBoxMail.Text)
+            Assert.Equal("登録します", form.txtNewSubject.Text)
+            Assert.Equal("メールを送ります", form.txtNewBody.Text)
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.Matches("^spam_Mail#c#.+#c#登録します#c#メールを送ります", IO.File.ReadAllText(appPath & "/MailSendList.txt", Text.Encoding.Default))
         End Using
     End Sub
 
