@@ -129,7 +129,9 @@ Partial Public Class Form1
 
             myPhotoName2 = My.Computer.Name & Now.ToString("MMddHHmmss") & ".jpg"
             myPhotoName = strAppPath & "\data\" & myPhotoName2
-            bmp.Save(myPhotoName, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Dim fsSave As New System.IO.FileStream(myPhotoName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            bmp.Save(fsSave, System.Drawing.Imaging.ImageFormat.Jpeg)
+            fsSave.Close()
 
             g.Dispose()
             bmp.Dispose()

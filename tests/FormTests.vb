@@ -270,6 +270,74 @@ Public Class FormTests
         End Using
     End Sub
 
+    '新規メール作成からカメラを起動する
+    Private Function PhoneWithCamera() As keitai.Form1
+        Dim form As keitai.Form1 = StartPhone()
+        Choose(form, 2)
+        Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub CameraShowsFramesWithTheCountDownAndReturnLeavesWithoutAPhoto()
+        Using form As keitai.Form1 = PhoneWithCamera()
+            Assert.True(form.pnlCamera.Visible And form.Timer4.Enabled)
+            Fire(form.Timer4, "Tick", EventArgs.Empty)
+            Dim first As Image = form.picCapture.Image
+            Assert.NotNull(first)
+            Assert.Equal("撮影残り時間　29秒", form.lblCamera3.Text)
+            Fire(form.Timer4, "Tick", EventArgs.Empty)
+            Fire(form.Timer4, "Tick", EventArgs.Empty)
+            Assert.Equal("撮影残り時間　28秒", form.lblCamera3.Text)
+            Assert.NotSame(first, form.picCapture.Image)
+            form.btnNet.PerformClick()
+            Assert.False(form.pnlCamera.Visible Or form.Timer4.Enabled)
+            Assert.Equal("カメラ", form.lblButtonUp.Text)
+            Assert.Empty(IO.Directory.GetFiles(appPath & "/data"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShootSavesA200x150JpegShownInTheMailAndPhotoDeleteDropsIt()
+        Using form As keitai.Form1 = PhoneWithCamera()
+            Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+            Dim photo As String = IO.Directory.GetFiles(appPath & "/data").Single()
+            Assert.Matches(My.Computer.Name & "\d{10}\.jpg$", photo)
+            Using saved As Image = Image.FromFile(photo)
+                Assert.Equal(Imaging.ImageFormat.Jpeg, saved.RawFormat)
+                Assert.Equal(New Size(200, 150), saved.Size)
+            End Using
+            Assert.True(form.picMail.Visible And Not form.pnlCamera.Visible)
+            Assert.Equal(New Size(200, 150), form.picMail.Image.Size)
+            Assert.Equal("写真削除", form.lblButtonCenter.Text)
+            Fire(form.lblButtonCenter, "Click", EventArgs.Empty)
+            Assert.False(form.picMail.Visible)
+            form.ComboBoxMail.Text = "B"
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.DoesNotContain("{photo}", IO.File.ReadAllText(appPath & "/MailSendList.txt", Text.Encoding.Default))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoMailUploadsThePhotoAndTheInboxShowsIt()
+        Using form As keitai.Form1 = PhoneWithCamera()
+            Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+            Dim photo As String = IO.Directory.GetFiles(appPath & "/data").Single()
+            Dim bytes() As Byte = IO.File.ReadAllBytes(photo)
+            form.ComboBoxMail.Text = My.Computer.Name
+            form.txtNewSubject.Text = "写真"
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.Equal(bytes, IO.File.ReadAllBytes(appPath & "/wwwdoc/webmail/data/" & IO.Path.GetFileName(photo)))
+            Assert.True(WaitFor(Function() ReceiveList().Contains("{photo}" & IO.Path.GetFileName(photo) & "{/photo}")))
+            IO.File.Delete(photo)
+            Choose(form, 0)
+            Assert.True(WaitFor(Function() form.ListBox1.Items.Count = 1))
+            Assert.True(form.picMail.Visible)
+            Assert.Equal(New Size(200, 150), form.picMail.Image.Size)
+            Assert.Equal(bytes, IO.File.ReadAllBytes(photo))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DragMovesTheWindowByTheMouseMove()
         Using form As New keitai.Form1

@@ -75,7 +75,7 @@ Public Class Engine
     Private position As Integer = -1
     Private focused As Integer = -1     '選ばれているリンクの番号
 
-    'ページを取得して差し替え、読み込みのイベントは Go から戻ったあとに UI スレッドで出す
+    'ページを取得し、Go から戻ったあとに UI スレッドで差し替えて読み込みのイベントを出す
     Friend Sub Open(ByVal url As String, ByVal postData As String, ByVal addToHistory As Boolean)
         Dim html As String
         Try
@@ -91,8 +91,7 @@ Public Class Engine
         Catch ex As Exception
             html = "<html><body>" & Net.WebUtility.HtmlEncode(ex.Message) & "</body></html>"
         End Try
-        page = New Document(Me, url, html)
-        focused = -1
+        Dim loaded As New Document(Me, url, html)
         If addToHistory Then
             history.RemoveRange(position + 1, history.Count - position - 1)
             history.Add(url)
@@ -100,6 +99,8 @@ Public Class Engine
         End If
         view.BeginInvoke(New MethodInvoker(Sub()
                                                RaiseEvent LoadStarted(Me, New LoadStartedEventArgs(url, ""))
+                                               page = loaded
+                                               focused = -1
                                                RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(url))
                                                RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs(url))
                                                view.Invalidate()
