@@ -118,6 +118,8 @@ Public Class Engine
         Dim y As Single = 4
         Dim width As Integer = view.ClientSize.Width - 8
         Dim linkFont As New Font(view.Font, FontStyle.Underline)
+        Dim focusedLink As Node = Nothing
+        If focused >= 0 Then focusedLink = Links()(focused)
         For Each n As Node In page.Descendants(True)
             Dim text As String = ""
             If n.Tag = "a" Then
@@ -129,7 +131,7 @@ Public Class Engine
                 Dim font As Font = view.Font
                 If n.Tag = "a" Then font = linkFont
                 Dim size As SizeF = e.Graphics.MeasureString(text, font, width)
-                If n.Tag = "a" AndAlso Links().IndexOf(n) = focused Then
+                If n Is focusedLink Then
                     e.Graphics.FillRectangle(Brushes.LightSkyBlue, 4, y, size.Width, size.Height)
                 End If
                 e.Graphics.DrawString(text, font, If(n.Tag = "a", Brushes.Blue, Brushes.Black), New RectangleF(4, y, width, size.Height))
