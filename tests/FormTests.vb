@@ -129,6 +129,22 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub TypedPageThatCannotBeLoadedShowsItsErrorAndTheNextTypedPageShows()
+        Using form As keitai.Form1 = StartPhone()
+            form.btnNet.PerformClick()
+            form.txtURL.Text = form.txtURL.Text.Replace("index.php", "nothere.php")
+            form.btnNet.PerformClick()
+            Assert.True(WaitFor(Function() PageOf(form.WebBrowser1) = "/wwwdoc/nothere.php"))
+            Assert.Contains("404", form.WebBrowser1.Document.Body.InnerText)
+            Assert.True(form.Visible)
+            form.btnNet.PerformClick()
+            form.txtURL.Text = form.txtURL.Text.Replace("nothere.php", "page3.php")
+            form.btnURL.PerformClick()
+            Assert.True(WaitFor(Function() PageOf(form.WebBrowser1) = "/wwwdoc/page3.php"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScrollBarBoxSetsTheBrowsersScrollBarsAndPowerCloses()
         Using form As keitai.Form1 = StartPhone()
             form.CheckBox1.Checked = False

@@ -88,7 +88,7 @@ Public Class Engine
                     html = wc.UploadString(url, postData)
                 End If
             End Using
-        Catch ex As Exception
+        Catch ex As System.Exception
             html = "<html><body>" & Net.WebUtility.HtmlEncode(ex.Message) & "</body></html>"
         End Try
         Dim loaded As New Document(Me, url, html)
