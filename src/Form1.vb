@@ -112,11 +112,12 @@ Partial Public Class Form1
         Dim img As Image
         Dim iData As IDataObject
         myCameraTimer = 0
+        myPhotoName = ""
 
         SendMessage(hWnd, WM_CAP_EDIT_COPY, 0, 0)
         ' Capture single frame
         iData = Clipboard.GetDataObject()  ' Get object from clipboard
-        If iData.GetDataPresent(GetType(System.Drawing.Bitmap)) Then ' is object bitmap type
+        If Not iData Is Nothing AndAlso iData.GetDataPresent(GetType(System.Drawing.Bitmap)) Then ' is object bitmap type
             Dim result As Image = iData.GetData(GetType(System.Drawing.Bitmap))
             picCapture.Image = result
             If System.IO.File.Exists(strAppPath & "\se-033.wav") Then
@@ -135,6 +136,7 @@ Partial Public Class Form1
 
             g.Dispose()
             bmp.Dispose()
+            picCapture.Image = Nothing
             result.Dispose()
 
         End If
@@ -643,6 +645,7 @@ Partial Public Class Form1
                         picMail.Visible = True
                         picMail.Left = Panel1.Left + 50
                     Catch
+                        picMail.Visible = False
                     End Try
                 End If
 
@@ -763,6 +766,7 @@ Partial Public Class Form1
                         picMail.Visible = True
                         picMail.Left = Panel1.Left + 50
                     Catch
+                        picMail.Visible = False
                     End Try
                 End If
                 lblMailBody.Text = Strings.Left(lblMailBody.Text, lblMailBody.Text.IndexOf("{photo}"))
@@ -907,6 +911,7 @@ Partial Public Class Form1
                         picMail.Visible = True
                         picMail.Left = Panel1.Left + 50
                     Catch
+                        picMail.Visible = False
                     End Try
                 End If
                 lblMailBody.Text = Strings.Left(lblMailBody.Text, lblMailBody.Text.IndexOf("{photo}"))
@@ -950,6 +955,7 @@ Partial Public Class Form1
                         picMail.Visible = True
                         picMail.Left = Panel1.Left + 50
                     Catch
+                        picMail.Visible = False
                     End Try
                 End If
                 lblMailBody.Text = Strings.Left(lblMailBody.Text, lblMailBody.Text.IndexOf("{photo}"))
@@ -1066,6 +1072,7 @@ Partial Public Class Form1
 
         doc = WebBrowser2.Document
         heFrom = doc.All("MailFrom")
+        If heFrom Is Nothing Then Exit Sub
         heFrom.InnerText = My.Computer.Name
         heTo = doc.All("MailTo")
         heTo.InnerText = ""
@@ -1188,19 +1195,22 @@ Partial Public Class Form1
     End Sub
 
     Private Sub subCameraClose()
+        Timer4.Stop()
         myCameraTimer = 0
         myCameraFlag = False
 
         pnlCamera.Visible = False
         Capture_and_Save()
-        picMail.Visible = True
-        picMail.Left = Panel1.Left + 50
-        Dim fs As New System.IO.FileStream( _
-            myPhotoName, _
-            System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read)
-        picMail.Image = System.Drawing.Image.FromStream(fs)
-        fs.Close()
+        If myPhotoName <> "" Then
+            picMail.Visible = True
+            picMail.Left = Panel1.Left + 50
+            Dim fs As New System.IO.FileStream( _
+                myPhotoName, _
+                System.IO.FileMode.Open, _
+                System.IO.FileAccess.Read)
+            picMail.Image = System.Drawing.Image.FromStream(fs)
+            fs.Close()
+        End If
 
         lblButtonLeft.Visible = True
         lblButtonUp.Text = "カメラ"

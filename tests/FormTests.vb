@@ -323,10 +323,31 @@ Public Class FormTests
                 Assert.Equal(Imaging.ImageFormat.Jpeg, saved.RawFormat)
                 Assert.Equal(New Size(200, 150), saved.Size)
             End Using
-            Assert.True(form.picMail.Visible And Not form.pnlCamera.Visible)
+            Assert.True(form.picMail.Visible And Not form.pnlCamera.Visible And Not form.Timer4.Enabled)
             Assert.Equal(New Size(200, 150), form.picMail.Image.Size)
             Assert.Equal("写真削除", form.lblButtonCenter.Text)
             Fire(form.lblButtonCenter, "Click", EventArgs.Empty)
+            Assert.False(form.picMail.Visible)
+            form.ComboBoxMail.Text = "B"
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.DoesNotContain("{photo}", IO.File.ReadAllText(appPath & "/MailSendList.txt", Text.Encoding.Default))
+        End Using
+    End Sub
+
+    'カメラを外してもう一度撮る：開き直したカメラは描け、前の写真は表示も送信もされない
+    <Fact>
+    Public Sub ShootWithTheCameraUnpluggedShowsAndSendsNoOldPhoto()
+        Using form As keitai.Form1 = PhoneWithCamera()
+            Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+            Environment.SetEnvironmentVariable("STANDIN_NO_CAMERA", "1")
+            Try
+                Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+                form.picCapture.DrawToBitmap(New Bitmap(form.picCapture.Width, form.picCapture.Height), form.picCapture.ClientRectangle)
+                Fire(form.Timer4, "Tick", EventArgs.Empty)
+                Fire(form.lblButtonUp, "Click", EventArgs.Empty)
+            Finally
+                Environment.SetEnvironmentVariable("STANDIN_NO_CAMERA", Nothing)
+            End Try
             Assert.False(form.picMail.Visible)
             form.ComboBoxMail.Text = "B"
             Fire(form.lblButtonLeft, "Click", EventArgs.Empty)

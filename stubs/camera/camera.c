@@ -1,20 +1,29 @@
 /* Stand-in camera driver: avicap32.dll and the three user32 calls that keitai's
    camera code makes, as one native library for Mono on Linux (loaded as
    libavicap32.so and libuser32.so). It is not a device: it offers one driver
-   and, on WM_CAP_EDIT_COPY, puts a computed frame on the program's clipboard
-   through Mono's embedding API (resolved from the running mono). */
+   and, while it is connected, puts a computed frame on the program's clipboard
+   on WM_CAP_EDIT_COPY through Mono's embedding API (resolved from the running
+   mono). With STANDIN_NO_CAMERA set, no camera is attached. */
 #include <stdint.h>
+#include <stdlib.h>
 #include <string.h>
 #include <mono/metadata/appdomain.h>
 #include <mono/metadata/assembly.h>
 #include <mono/metadata/debug-helpers.h>
 #include <mono/metadata/object.h>
 
+#define WM_CAP_DRIVER_CONNECT 0x40A
+#define WM_CAP_DRIVER_DISCONNECT 0x40B
 #define WM_CAP_EDIT_COPY 0x41E
 #define FRAME_W 320
 #define FRAME_H 240
 
-static int frame_count;
+static int frame_count, connected;
+
+static int camera_attached(void)
+{
+    return getenv("STANDIN_NO_CAMERA") == NULL;
+}
 
 /* Mono copies the whole buffer back into the caller's string: pad it with spaces to the end */
 static void copy_padded(char *buf, int size, const char *text)
@@ -28,7 +37,7 @@ static void copy_padded(char *buf, int size, const char *text)
 
 int capGetDriverDescriptionA(short index, char *name, int name_size, char *ver, int ver_size)
 {
-    if (index != 0)
+    if (index != 0 || !camera_attached())
         return 0;
     copy_padded(name, name_size, "Stand-in Camera");
     copy_padded(ver, ver_size, "1.0");
@@ -47,6 +56,7 @@ int SetWindowPos(int hwnd, int after, int x, int y, int cx, int cy, int flags)
 
 int DestroyWindow(int hwnd)
 {
+    connected = 0;
     return 1;
 }
 
@@ -132,7 +142,11 @@ static void copy_frame_to_clipboard(void)
 
 int SendMessageA(int hwnd, int msg, int wparam, int lparam)
 {
-    if (msg == WM_CAP_EDIT_COPY)
+    if (msg == WM_CAP_DRIVER_CONNECT)
+        return connected = wparam == 0 && camera_attached();
+    if (msg == WM_CAP_DRIVER_DISCONNECT)
+        connected = 0;
+    if (msg == WM_CAP_EDIT_COPY && connected)
         copy_frame_to_clipboard();
     return 1;
 }
