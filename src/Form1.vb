@@ -109,7 +109,6 @@ Partial Public Class Form1
 
     Private Sub Capture_and_Save()
 
-        Dim img As Image
         Dim iData As IDataObject
         myCameraTimer = 0
         myPhotoName = ""
@@ -168,7 +167,6 @@ Partial Public Class Form1
 
     End Sub
     Private Sub btnUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click
-        Dim i As Integer
         WebBrowser1.Focus()
         My.Computer.Keyboard.SendKeys("+{TAB}")
         If myMode = "RM" Then
@@ -837,7 +835,7 @@ Partial Public Class Form1
 
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
-        Dim strPhotoName, strMailString, strPhotoURL As String
+        Dim strPhotoName, strPhotoURL As String
         Dim wc As System.Net.WebClient
         Dim doc As HtmlDocument
         If myMode = "M" Then
