@@ -1250,10 +1250,10 @@ Partial Public Class Form1
 
         Dim sw As New System.IO.StreamWriter(myAppPath & "\MailReceiveList.txt", True, System.Text.Encoding.Default)
         For i = ListBox1.Items.Count - 1 To 0 Step -1
-            Dim kk As String = ListBox1.Items.Item(i).ToString
-            kk = kk.Substring(kk.IndexOf(":") + 2)
+            Dim strSubject As String = ListBox1.Items.Item(i).ToString
+            strSubject = strSubject.Substring(strSubject.IndexOf(":") + 2)
             sw.Write(mySendAddress(i) & "#c#" & mySendDate(i) & "#c#" & _
-                kk & "#c#" & mySendBody(i) & "{CrLf}")
+                strSubject & "#c#" & mySendBody(i) & "{CrLf}")
         Next
         sw.Close()
         sw.Dispose()
@@ -1274,25 +1274,25 @@ Partial Public Class Form1
     End Sub
 
     Private Sub subMailToWebPage()
-        Dim i, j, aa, bb As Integer
-        Dim cc As String
-        cc = lblMailBody.Text
-        aa = cc.IndexOf("http://")
-        If aa < 0 Then
+        Dim i, j, iURLStart, iCharCode As Integer
+        Dim strURL As String
+        strURL = lblMailBody.Text
+        iURLStart = strURL.IndexOf("http://")
+        If iURLStart < 0 Then
             Exit Sub
         Else
-            j = aa
+            j = iURLStart
         End If
-        For i = aa + 7 To cc.Length - 1  '最後のBODY
-            bb = Asc(cc.Substring(i, 1))
-            If bb >= &H2D And bb <= &H7E Then
+        For i = iURLStart + 7 To strURL.Length - 1  '最後のBODY
+            iCharCode = Asc(strURL.Substring(i, 1))
+            If iCharCode >= &H2D And iCharCode <= &H7E Then
                 j = i
             Else
 
                 Exit For
             End If
         Next i
-        cc = cc.Substring(aa, j - aa + 1)
+        strURL = strURL.Substring(iURLStart, j - iURLStart + 1)
 
         Panel1.Visible = False
         lblURL.Visible = False
@@ -1300,7 +1300,7 @@ Partial Public Class Form1
         btnURL.Visible = False
         WebBrowser1.Visible = True
         myMode = "W"            'ウェブページ表示
-        WebBrowser1.Navigate(cc)
+        WebBrowser1.Navigate(strURL)
 
     End Sub
 
