@@ -59,7 +59,7 @@ Partial Public Class Form1
     Private myCameraFlag As Boolean
     Private myWebBrowser2Flag As Integer        'read/receiveが完了しているかをしめす
 
-    Private strVideoSource As Integer
+    Private iVideoSource As Integer
     Private hWnd As Integer
 
     Public Sub New()
@@ -70,16 +70,16 @@ Partial Public Class Form1
     Private Sub StopPreviewWindow()
         ' Stop previwing and close it
         SendMessage(hWnd, WM_CAP_DRIVER_DISCONNECT, _
-           strVideoSource, 0)
+           iVideoSource, 0)
         DestroyWindow(hWnd)
     End Sub
 
     Private Sub PreviewVideo(ByVal pbCtrl As PictureBox)
         ' Preview it to the choosen picturebox
-        hWnd = capCreateCaptureWindowA(strVideoSource, _
+        hWnd = capCreateCaptureWindowA(iVideoSource, _
            WS_VISIBLE Or WS_CHILD, 0, 0, 0, 0, pbCtrl.Handle.ToInt32, 0)
         If SendMessage(hWnd, WM_CAP_DRIVER_CONNECT, _
-           strVideoSource, 0) Then
+           iVideoSource, 0) Then
             ' Set the preview scale
             SendMessage(hWnd, WM_CAP_SET_SCALE, True, 0)
             ' Set the preview rate
@@ -102,7 +102,7 @@ Partial Public Class Form1
        Handles cboDevice.SelectedIndexChanged
         ' Stop any previewing Video
         StopPreviewWindow()
-        strVideoSource = cboDevice.SelectedIndex
+        iVideoSource = cboDevice.SelectedIndex
         ' Preview it in the picVideo
         PreviewVideo(picVideo)
     End Sub
@@ -1173,7 +1173,7 @@ Partial Public Class Form1
             pnlCamera.Left = Panel1.Left + 4
 
             StopPreviewWindow()
-            strVideoSource = 0
+            iVideoSource = 0
             PreviewVideo(picVideo)
 
             Timer4.Interval = 500
