@@ -35,7 +35,7 @@ Partial Public Class Form1
     Public Declare Function DestroyWindow Lib "user32" (ByVal hndw As Integer) As Boolean
 
     Private myPhotoName As String       '保存する写真ファイルのフルパス
-    Private myPhotoName2 As String       '保存する写真ファイルの名
+    Private myPhotoFileName As String       '保存する写真ファイルの名
     Private myPhotoBaseURL As String    '送信する写真ファイルのURL（php時）
     Private myMailAddressList(100) As String    'メールアドレス帳初期: WebMailフォーム
     Private myMailAddress As String     'メールアドレス帳:位置の記憶（保存用）: WebMailフォーム
@@ -127,8 +127,8 @@ Partial Public Class Form1
             Dim g As Graphics = Graphics.FromImage(bmp)
             g.DrawImage(result, 0, 0, 200, 150)
 
-            myPhotoName2 = My.Computer.Name & Now.ToString("MMddHHmmss") & ".jpg"
-            myPhotoName = strAppPath & "\data\" & myPhotoName2
+            myPhotoFileName = My.Computer.Name & Now.ToString("MMddHHmmss") & ".jpg"
+            myPhotoName = strAppPath & "\data\" & myPhotoFileName
             Dim fsSave As New System.IO.FileStream(myPhotoName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
             bmp.Save(fsSave, System.Drawing.Imaging.ImageFormat.Jpeg)
             fsSave.Close()
@@ -847,7 +847,7 @@ Partial Public Class Form1
             myWebBrowser2Flag = 0
 
             myPhotoName = ""
-            myPhotoName2 = ""
+            myPhotoFileName = ""
 
             Select Case ListBox1.SelectedIndex
                 Case 0  '受信メールを閲覧
