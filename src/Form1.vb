@@ -472,7 +472,7 @@ Partial Public Class Form1
         heSubject.InnerText = txtNewSubject.Text
 
         heBody = doc.All("MailBody")
-        If myPhotoName <> "" Then
+        If picMail.Visible And myPhotoName <> "" Then
             heBody.InnerText = txtNewBody.Text & "{photo}" & Replace(myPhotoName, strAppPath & "\data\", "") & "{/photo}"
         Else
             heBody.InnerText = txtNewBody.Text
@@ -482,11 +482,11 @@ Partial Public Class Form1
         myWebBrowser2Flag = 0
 
         ''''前処理　写真アップロード
-        If myPhotoName <> "" Then
+        If picMail.Visible And myPhotoName <> "" Then
             '正式URLにmail urlで読み替え
-            strPhotoName = txtURL.Text.Replace("/index.asp", "/webmail/upload.asp")
-            If txtURL.Text.IndexOf(".php") > 1 Then
-                strPhotoName = txtURL.Text.Replace("/index.php", "/webmail/upload.php")
+            strPhotoName = myMailURL.Replace("/webmail.asp", "/upload.asp")
+            If myMailURL.IndexOf(".php") > 1 Then
+                strPhotoName = myMailURL.Replace("/webmail.php", "/upload.php")
             End If
             My.Computer.Network.UploadFile(myPhotoName, strPhotoName, "", "", True, 60000, FileIO.UICancelOption.DoNothing)
         End If
@@ -1295,6 +1295,7 @@ Partial Public Class Form1
         strURL = strURL.Substring(iURLStart, j - iURLStart + 1)
 
         Panel1.Visible = False
+        picMail.Visible = False
         lblURL.Visible = False
         txtURL.Visible = False
         btnURL.Visible = False

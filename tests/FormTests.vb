@@ -55,11 +55,12 @@ Public Class FormTests
         form.ListBox1.SelectedIndex = n
     End Sub
 
-    '受信Box に、A からの 2 通（新しい方に URL）を受け取って表示する
+    '受信Box に、A からの 2 通（新しい方に URL と写真）を受け取って表示する
     Private Function PhoneWithInbox() As keitai.Form1
         Dim form As keitai.Form1 = StartPhone()
+        Call New Bitmap(8, 8).Save(appPath & "/data/p.jpg", Imaging.ImageFormat.Jpeg)
         Post("A", My.Computer.Name, "古い題名", "古い本文")
-        Post("A", My.Computer.Name, "新しい題名", "見てください http://127.0.0.1:8716/wwwdoc/page3.php")
+        Post("A", My.Computer.Name, "新しい題名", "見てください http://127.0.0.1:8716/wwwdoc/page3.php{photo}p.jpg{/photo}")
         Choose(form, 0)
         Assert.True(WaitFor(Function() form.ListBox1.Items.Count = 2))
         Return form
@@ -194,7 +195,7 @@ Public Class FormTests
             Assert.True(form.lblButtonCenter.Visible)
             Fire(form.lblButtonCenter, "Click", EventArgs.Empty)
             Assert.True(WaitFor(Function() PageOf(form.WebBrowser1) = "/wwwdoc/page3.php"))
-            Assert.True(form.WebBrowser1.Visible And Not form.Panel1.Visible)
+            Assert.True(form.WebBrowser1.Visible And Not form.Panel1.Visible And Not form.picMail.Visible)
         End Using
     End Sub
 
@@ -220,6 +221,9 @@ Public Class FormTests
             Assert.Equal("A", form.ComboBoxMail.Text)
             Assert.Equal("Re: 古い題名", form.txtNewSubject.Text)
             Assert.Equal("古い本文", form.txtNewBody.Text)
+            '写真付きのメールを表示した後でも、写真のないメールへの返信は写真なしで届く
+            Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
+            Assert.Matches("#c#Re: 古い題名#c#古い本文#s#", Post("A", "", "", ""))
         End Using
     End Sub
 
@@ -361,6 +365,8 @@ Public Class FormTests
             Fire(form.lblButtonUp, "Click", EventArgs.Empty)
             Dim photo As String = IO.Directory.GetFiles(appPath & "/data").Single()
             Dim bytes() As Byte = IO.File.ReadAllBytes(photo)
+            'アドレス欄に別のページを入れていても、写真は webmail に送る
+            form.txtURL.Text = form.txtURL.Text.Replace("index.php", "page3.php")
             form.ComboBoxMail.Text = My.Computer.Name
             form.txtNewSubject.Text = "写真"
             Fire(form.lblButtonLeft, "Click", EventArgs.Empty)
